@@ -104,9 +104,9 @@ Public Class AppRun
     End Function
 
     Public Shared Sub Click(ByVal Name As String)
+        Assert.True(FindWindow(Name) IsNot Nothing, "no window " & Name)
+        Threading.Thread.Sleep(500) 'where it stands once it is laid out
         Dim m = FindWindow(Name)
-        Assert.True(m IsNot Nothing, "no window " & Name)
-        Threading.Thread.Sleep(500)
         Run("xdotool", String.Format("mousemove {0} {1} mousedown 1 mouseup 1", CInt(m.Groups(2).Value) + 5, CInt(m.Groups(3).Value) + 5))
         Threading.Thread.Sleep(1000)
     End Sub
