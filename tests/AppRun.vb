@@ -22,11 +22,7 @@ Public Class AppRun
             If f.EndsWith(".dll") Or f.Contains("UpdateExe.exe") Then File.Copy(f, Path.Combine(AppDir, Path.GetFileName(f)))
         Next
         File.Copy("/usr/bin/mono-sgen", Path.Combine(AppDir, "UpdateExe"))
-        For Each f In Directory.GetFiles(Path.Combine(Root, "stubs/server"), "*", SearchOption.AllDirectories)
-            Dim target = ServerDir & f.Substring(Path.Combine(Root, "stubs/server").Length)
-            Directory.CreateDirectory(Path.GetDirectoryName(target))
-            File.Copy(f, target)
-        Next
+        FileIO.FileSystem.CopyDirectory(Path.Combine(Root, "stubs/server"), ServerDir)
         File.Copy(Path.Combine(Root, "stubs/OldUpdataFile.dat"), OldIni)
         Started.Add(StartServer(ServerDir, Port))
         For Each f In {OldIni, ServerIni}
