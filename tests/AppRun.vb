@@ -65,8 +65,11 @@ Public Class AppRun
     Public Function Start() As Process
         Dim si As New ProcessStartInfo(Path.Combine(AppDir, "UpdateExe"), "UpdateExe.exe") With {.UseShellExecute = False, .WorkingDirectory = AppDir}
         si.EnvironmentVariables("MONO_IOMAP") = "all"
-        Start = Process.Start(si)
-        Started.Add(Start)
+        For i = 1 To 3 'under load, Mono's WinForms now and then fails to open the display and ends at once with 1
+            Start = Process.Start(si)
+            Started.Add(Start)
+            If Not Start.WaitForExit(2000) OrElse Start.ExitCode <> 1 Then Exit For
+        Next
     End Function
 
     'a native process with this name that runs until it is ended (a copy of sleep)
