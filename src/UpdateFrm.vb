@@ -384,7 +384,7 @@ Public Class UpdateFrm
             fs.Write(bArr, 0, readCount)
             iTimeLimit = DateDiff(DateInterval.Second, dTime, Now)
             FCurr = FCurr + readCount
-            i = Math.Round(FCurr / TotalSize * 100, 2)
+            i = Int(FCurr / TotalSize * 100)
 
             Panel2.Width = Int((Panel1.Width * i) / 100)
             Label1.Text = i & " %"
@@ -403,6 +403,7 @@ Public Class UpdateFrm
 
             End If
             Application.DoEvents()
+            readCount = 0 '读取出错时为 0，结束循环
             readCount = ms.Read(bArr, 0, bArr.Length) '再次执行，循环读取
         End While
 

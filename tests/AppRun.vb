@@ -14,7 +14,7 @@ Public Class AppRun
     Public ReadOnly OldIni As String = Path.Combine(AppDir, "OldUpdataFile.dat")
     Public ReadOnly ServerIni As String = Path.Combine(ServerDir, "UpdataFile.dat")
     Public ReadOnly Port As Integer
-    Private ReadOnly Started As New List(Of Process)
+    Public ReadOnly Started As New List(Of Process)
 
     Public Sub New()
         Directory.CreateDirectory(AppDir & "/bak")
@@ -45,10 +45,10 @@ Public Class AppRun
         l.Stop()
     End Function
 
-    'python3's http.server on 127.0.0.1 serving Folder; returns once it answers
-    Public Shared Function StartServer(ByVal Folder As String, ByRef Port As Integer) As Process
+    'python3's http.server (or the python Script) on 127.0.0.1 serving Folder; returns once it answers
+    Public Shared Function StartServer(ByVal Folder As String, ByRef Port As Integer, Optional ByVal Script As String = "-m http.server") As Process
         Port = FreePort()
-        StartServer = Process.Start(New ProcessStartInfo("python3", "-m http.server " & Port & " --bind 127.0.0.1 --directory " & Folder) With {.UseShellExecute = False, .RedirectStandardOutput = True, .RedirectStandardError = True})
+        StartServer = Process.Start(New ProcessStartInfo("python3", Script & " " & Port & " --bind 127.0.0.1 --directory " & Folder) With {.UseShellExecute = False, .RedirectStandardOutput = True, .RedirectStandardError = True})
         StartServer.BeginOutputReadLine()
         StartServer.BeginErrorReadLine()
         For i = 1 To 100

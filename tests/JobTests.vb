@@ -21,6 +21,12 @@ Public Class JobTests
             Assert.Equal(r.Bytes("DemoSoft.exe"), r.Bytes("bak/DemoSoft.exe"))
             Assert.True(Demo.WaitForExit(5000))
         End Using
+        Using r As New AppRun 'the connection breaks off mid-download: nothing is saved or offered
+            Dim Port As Integer
+            r.Started.Add(AppRun.StartServer(r.ServerDir, Port, Path.Combine(AppRun.Root, "tests/ResetServer.py")))
+            WindowStays(r, "http://127.0.0.1:" & Port & "/soft/DemoSoft_Setup.exe")
+            Assert.False(File.Exists(Path.Combine(r.AppDir, "bak/UpDownFile.exe")))
+        End Using
     End Sub
 
     <Fact>
@@ -86,9 +92,9 @@ Public Class JobTests
         End Using
     End Sub
 
-    'the package can't be fetched: the update window stays
-    Private Shared Function WindowStays(ByVal r As AppRun) As Process
-        EditIniFile.WriteIni(r.ServerIni, "main", "upExeFUrl", "http://127.0.0.1:" & r.Port & "/soft/Missing.exe")
+    'the package can't be fetched (from Url, or a missing file): the update window stays
+    Private Shared Function WindowStays(ByVal r As AppRun, Optional ByVal Url As String = Nothing) As Process
+        EditIniFile.WriteIni(r.ServerIni, "main", "upExeFUrl", If(Url, "http://127.0.0.1:" & r.Port & "/soft/Missing.exe"))
         WindowStays = r.Start()
         Assert.NotNull(AppRun.FindWindow("跳过此次更新"))
     End Function
