@@ -440,7 +440,7 @@ Public Class UpdateFrm
             TitleNowW = Trim(TheProcess.MainWindowTitle)
             ProNamNow = Trim(TheProcess.ProcessName)
             If (Len(ExeFileName1) > 0 And Len(ProNamNow) > 0 And ProNamNow = Replace(ExeFileName1, ".exe", "")) _
-                Or (Len(TitleNowW) > 0 And Len(ExeTitle) > 0 And InStr(ExeTitle, TitleNowW) > 0) Then '哪一个，有窗体
+                Or (Len(TitleNowW) > 0 And Len(ExeTitle) > 0 And InStr(TitleNowW, ExeTitle) > 0) Then '哪一个，有窗体
                 TheProcess.Kill()
                 CloseExe = True
             End If
