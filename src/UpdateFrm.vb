@@ -41,7 +41,7 @@ Public Class UpdateFrm
 
         '【程序开始】
 
-        If AppPath = "E:\VS\UpdateExe\UpdateExe\bin\Debug" Then
+        If Application.StartupPath = "E:\VS\UpdateExe\UpdateExe\bin\Debug" Then
             Me.Visible = True
             Me.Opacity = 100
 
@@ -367,7 +367,7 @@ Public Class UpdateFrm
             SaveFile = SaveFilePath
         End If
 
-        FOld = My.Computer.FileSystem.GetFileInfo(SaveFile).Length
+        If IO.File.Exists(SaveFile) Then FOld = My.Computer.FileSystem.GetFileInfo(SaveFile).Length
         If FOld > FMax Then
             IO.File.Delete(SaveFile)
         End If
