@@ -41,7 +41,7 @@ Public Class UpdateFrm
 
         '【程序开始】
 
-        If Application.StartupPath = "E:\VS\UpdateExe\UpdateExe\bin\Debug" Then
+        If Application.StartupPath = PathOK Then
             Me.Visible = True
             Me.Opacity = 100
 
@@ -557,7 +557,7 @@ Public Class UpdateFrm
         '==================================================
         If Len(SoftExeFileName) > 0 Then '处理第1软件的打开运行
             Exe1Path = AppPath & "\" & SoftExeFileName
-            Shell(Exe1Path, 1)
+            Shell(Exe1Path, AppWinStyle.NormalFocus)
         End If
         Timer1.Enabled = True
     End Sub
