@@ -1,6 +1,6 @@
 '升级窗体共用的开关和网址函数
 Module NetModule
-    Public wwwS As Boolean '为 True 时出错继续运行（On Error Resume Next）
+    Public IsRelease As Boolean '不在开发目录 PathOK 运行时为 True：出错继续运行（On Error Resume Next）
 
     '网址在 TimeOut 毫秒内能成功打开返回 True；出错状态、连不上、主机不存在或超时返回 False
     Public Function IsUrlOK(ByVal Url As String, ByVal TimeOut As Integer) As Boolean

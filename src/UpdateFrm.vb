@@ -31,7 +31,7 @@ Public Class UpdateFrm
 
     Private Sub Update_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Dim iniPath, upAutoUrl, NozhuUrl, DFName1, DFname2, DFname3, DFurl1, DFurl2, DFurl3 As String
-        Dim DownFileSize, rg, noUpBanBen, NOupSoft, upAuto, oldBanBen As String
+        Dim DownFileSize, HuanYuan, noUpBanBen, NOupSoft, upAuto, oldBanBen As String
 
         If PrevInstance(System.IO.Path.GetFileNameWithoutExtension(Application.ExecutablePath), True) Then
             OkExit = True
@@ -46,14 +46,14 @@ Public Class UpdateFrm
             Me.Opacity = 100
 
         Else
-            wwwS = True
+            IsRelease = True
             Me.WindowState = FormWindowState.Minimized
             Me.Opacity = 0
             Left = -1000
 
         End If
 
-        If wwwS Then
+        If IsRelease Then
             On Error Resume Next
         End If
 
@@ -63,8 +63,8 @@ Public Class UpdateFrm
             Label1.Text = "老配置文件不存在"
         End If
 
-        rg = EditIniFile.ReadIni(oldUPPath, "main", "HuanYuan", "")
-        If rg = "1" Then
+        HuanYuan = EditIniFile.ReadIni(oldUPPath, "main", "HuanYuan", "")
+        If HuanYuan = "1" Then
             OleExeBak = EditIniFile.ReadIni(oldUPPath, "main", "OleExeBak", "")
             SoftExeFileName = EditIniFile.ReadIni(oldUPPath, "main", "SoftExeFileName", "")
             SoftExeFileName2 = EditIniFile.ReadIni(oldUPPath, "main", "SoftExeFileName2", "")
@@ -95,7 +95,7 @@ Public Class UpdateFrm
         iniPathLocal = AppPath & "\UpdataFile.dat"
 
         Dim NoDayOk As Boolean
-        Dim Exit_IsHttp As Boolean
+        Dim IsUpAuto As Boolean
         Dim upSeFUrl2 As String
         Dim upNoDSe As String
         Dim SeIniPath As String
@@ -133,7 +133,7 @@ Public Class UpdateFrm
 
             upAuto = EditIniFile.ReadIni(iniPath, "main2", "upAuto", "")
             If upAuto = "1" Then
-                Exit_IsHttp = True
+                IsUpAuto = True
                 upAutoUrl = EditIniFile.ReadIni(iniPath, "main2", "upAutoUrl", "")
                 If Len(upAutoUrl) < 3 Then
                     upAutoUrl = EditIniFile.ReadIni(iniPath, "main", "upExeFUrl", "")
@@ -190,13 +190,13 @@ Public Class UpdateFrm
 
             Dim assem As Reflection.Assembly = Reflection.Assembly.GetExecutingAssembly()
             Dim SigTou As Boolean
-            Dim verSoftare As String
+            Dim verSoftware As String
 
-            verSoftare = FileVersionInfo.GetVersionInfo(assem.Location).FileVersion.ToString
-            If Len(verSoftare) > 0 Then
-                verSoftare = Replace(verSoftare, ".0.0", "")
+            verSoftware = FileVersionInfo.GetVersionInfo(assem.Location).FileVersion.ToString
+            If Len(verSoftware) > 0 Then
+                verSoftware = Replace(verSoftware, ".0.0", "")
             End If
-            Label2.Text = Me.Text & " v" & verSoftare
+            Label2.Text = Me.Text & " v" & verSoftware
 
             Dim upNoDaySu As String = AppPath & "\su.dat"
             Dim TmpObj As Object
@@ -251,7 +251,7 @@ Public Class UpdateFrm
             UpBanBenV.Text = "最新版本号 " & UpBanBen
             DFileSizeV.Text = "文件大小 " & DownFileSize
 
-            If CSng(UpBanBen) > CSng(oldBanBen) And (Exit_IsHttp Or (UpBanBen <> noUpBanBen And Not NOupSoft = "1")) Then
+            If CSng(UpBanBen) > CSng(oldBanBen) And (IsUpAuto Or (UpBanBen <> noUpBanBen And Not NOupSoft = "1")) Then
                 Me.Left = 500
                 Me.Opacity = 100
                 Me.Visible = True
@@ -313,7 +313,7 @@ Public Class UpdateFrm
                             , Optional ByVal SaveFilePath As String = "" _
                             , Optional ByVal wwwName2 As String = "") As Integer
 
-        If wwwS Then
+        If IsRelease Then
             On Error Resume Next
         End If
 
@@ -340,7 +340,7 @@ Public Class UpdateFrm
         Button1.Visible = False
 
         Dim bArr() As Byte, readCount As Long
-        Dim iTimeLimit, i1, i2 As Integer  '速度
+        Dim iTimeUsed, i1, i2 As Integer  '速度
         Dim URLFile As String
         FMax = 2000000000 'UpDate_Limit_Size
         Dim ms As System.IO.Stream
@@ -350,7 +350,7 @@ Public Class UpdateFrm
         Dim sUrl As String
         Dim rp As System.Net.HttpWebResponse
         Dim rq As System.Net.HttpWebRequest
-        Dim dLoadFile As String
+        Dim dLoadSpeed As String
 
         UpDownFileV.Text = "下载地址  " & DownURL
         ReDim bArr(512) '分配内存空间
@@ -382,7 +382,7 @@ Public Class UpdateFrm
         readCount = ms.Read(bArr, 0, bArr.Length)
         While readCount > 0 And FCurr <= TotalSize And FCurr < FMax
             fs.Write(bArr, 0, readCount)
-            iTimeLimit = DateDiff(DateInterval.Second, dTime, Now)
+            iTimeUsed = DateDiff(DateInterval.Second, dTime, Now)
             FCurr = FCurr + readCount
             i = Int(FCurr / TotalSize * 100)
 
@@ -390,12 +390,12 @@ Public Class UpdateFrm
             Label1.Text = i & " %"
             iStart = iStart + readCount
 
-            If iTimeLimit >= 1 Then
-                dLoadFile = CStr(CInt(iStart / iTimeLimit / 1024)) & " K/S"
-                DSuDuV.Text = "下载速度 " & dLoadFile
+            If iTimeUsed >= 1 Then
+                dLoadSpeed = CStr(CInt(iStart / iTimeUsed / 1024)) & " K/S"
+                DSuDuV.Text = "下载速度 " & dLoadSpeed
                 txtState.Text = "  文件大小 " & (TotalSize / 1000 / 1000).ToString("F2") & " M" _
                               & vbCrLf & "  已下载 " & (FCurr / 1000 / 1000).ToString("F2") & " M" _
-                              & vbCrLf & "  下载速度 " & dLoadFile _
+                              & vbCrLf & "  下载速度 " & dLoadSpeed _
                               & vbCrLf & "  已下载 " & i & " %  还要 " & Int((TotalSize - FCurr) / iStart) & " S"
                 dTime = Now
                 iStart = 0
@@ -423,7 +423,7 @@ Public Class UpdateFrm
     End Function
 
     Public Function CloseExe(ByVal ExeFileName1 As String, ByVal ExeTitle As String) As Boolean
-        If wwwS Then
+        If IsRelease Then
             On Error Resume Next
         End If
 
@@ -447,7 +447,7 @@ Public Class UpdateFrm
         Next
     End Function
     Private Sub Timer1_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Timer1.Tick
-        If wwwS Then
+        If IsRelease Then
             On Error Resume Next
         End If
 
@@ -456,32 +456,32 @@ Public Class UpdateFrm
         Dispose()
         Close()
     End Sub
-    Private Function CheckOtSoft(ByVal FoderName As String, ByVal ExeFileName As String, ByVal DownOtSoftUrl As String) As Boolean
+    Private Function CheckOtSoft(ByVal FolderName As String, ByVal ExeFileName As String, ByVal DownOtSoftUrl As String) As Boolean
 
-        If wwwS Then
+        If IsRelease Then
             On Error Resume Next
         End If
 
         Dim NoExists, NoDirs As Boolean
         Dim TmpNESave, AppPath2, DirSoftPath1, DirSoftPath2, DirSoftPath3, OtSoftini, DirSoftPath As String
         TmpNESave = AppPath & OleExeBak & "\Jing.exe"
-        DirSoftPath1 = "D:\" & FoderName & "\" & ExeFileName
-        DirSoftPath2 = "E:\" & FoderName & "\" & ExeFileName
-        DirSoftPath3 = "F:\" & FoderName & "\" & ExeFileName
+        DirSoftPath1 = "D:\" & FolderName & "\" & ExeFileName
+        DirSoftPath2 = "E:\" & FolderName & "\" & ExeFileName
+        DirSoftPath3 = "F:\" & FolderName & "\" & ExeFileName
         AppPath2 = AppPath & "\" & ExeFileName
         OtSoftini = "D:\DalnolinUP.ini"
-        DirSoftPath = EditIniFile.ReadIni(OtSoftini, "main", FoderName, "")
+        DirSoftPath = EditIniFile.ReadIni(OtSoftini, "main", FolderName, "")
         If Len(DirSoftPath) = 0 Then  '路径
             DirSoftPath = AppPath2
-            EditIniFile.WriteIni(OtSoftini, "main", FoderName, DirSoftPath)
+            EditIniFile.WriteIni(OtSoftini, "main", FolderName, DirSoftPath)
         ElseIf Len(Dir(DirSoftPath)) = 0 Then
             DirSoftPath = ""
-            EditIniFile.WriteIni(OtSoftini, "main", FoderName, DirSoftPath)
+            EditIniFile.WriteIni(OtSoftini, "main", FolderName, DirSoftPath)
         Else
             AppPath2 = DirSoftPath
         End If
 
-        If wwwS Then
+        If IsRelease Then
             AppPath2 = DirSoftPath1
             DirSoftPath = DirSoftPath1
         End If
@@ -578,9 +578,9 @@ Public Class UpdateFrm
 
     Private Sub ExitSub()
         If OkExit Then Exit Sub
-        Dim sStr As MsgBoxResult
-        sStr = MsgBox("确定要 关闭退出 升级更新 吗 ?", MsgBoxStyle.Question + MsgBoxStyle.YesNo, "升级 提示")
-        If sStr = MsgBoxResult.Yes Then
+        Dim ExitAns As MsgBoxResult
+        ExitAns = MsgBox("确定要 关闭退出 升级更新 吗 ?", MsgBoxStyle.Question + MsgBoxStyle.YesNo, "升级 提示")
+        If ExitAns = MsgBoxResult.Yes Then
             OkExit = True
             ExitSubYes()
         Else
