@@ -189,10 +189,9 @@ Public Class UpdateFrm
             Exe1BckPath = AppPath & OleExeBak & "\" & SoftExeFileName
 
             Dim assem As Reflection.Assembly = Reflection.Assembly.GetExecutingAssembly()
-            Dim SigTou As Boolean
             Dim verSoftware As String
 
-            verSoftware = FileVersionInfo.GetVersionInfo(assem.Location).FileVersion.ToString
+            verSoftware = FileVersionInfo.GetVersionInfo(assem.Location).FileVersion
             If Len(verSoftware) > 0 Then
                 verSoftware = Replace(verSoftware, ".0.0", "")
             End If
@@ -228,7 +227,6 @@ Public Class UpdateFrm
                 NoDayOk = True
 
             End If
-            SigTou = False
             If Len(Dir(oldUPPath)) > 0 And NoDayOk Then  '有本地配置文件，并且没有禁止更新
                 Dim Dda As Date
                 Dda = My.Computer.FileSystem.GetFileInfo(upNoDaySu).CreationTime  '读取点击时间
@@ -341,13 +339,11 @@ Public Class UpdateFrm
 
         Dim bArr() As Byte, readCount As Long
         Dim iTimeUsed, i1, i2 As Integer  '速度
-        Dim URLFile As String
         FMax = 2000000000 'UpDate_Limit_Size
         Dim ms As System.IO.Stream
         Dim fs As IO.FileStream
 
         Dim dTime As Date
-        Dim sUrl As String
         Dim rp As System.Net.HttpWebResponse
         Dim rq As System.Net.HttpWebRequest
         Dim dLoadSpeed As String
@@ -356,11 +352,9 @@ Public Class UpdateFrm
         ReDim bArr(512) '分配内存空间
 
         If Len(SaveFilePath) = 0 Then
-            sUrl = DownURL
-            URLFile = sUrl
-            i1 = Len(URLFile)
-            i2 = InStrRev(URLFile, "/")
-            filename = Mid(URLFile, i2 + 1, i1)
+            i1 = Len(DownURL)
+            i2 = InStrRev(DownURL, "/")
+            filename = Mid(DownURL, i2 + 1, i1)
             SaveFile = Application.StartupPath & "\" & filename
 
         Else
@@ -375,8 +369,7 @@ Public Class UpdateFrm
         dTime = Now
         rq = System.Net.HttpWebRequest.Create(DownURL)
         rp = rq.GetResponse() '获取远程文件的大小
-        Dim whc As Net.WebHeaderCollection = rp.Headers
-        TotalSize = whc.Get("Content-Length")
+        TotalSize = rp.Headers.Get("Content-Length")
         ms = rp.GetResponseStream()
         fs = New System.IO.FileStream(SaveFile & ".tmp", System.IO.FileMode.Create)
         readCount = ms.Read(bArr, 0, bArr.Length)
@@ -391,7 +384,7 @@ Public Class UpdateFrm
             iStart = iStart + readCount
 
             If iTimeUsed >= 1 Then
-                dLoadSpeed = CStr(CInt(iStart / iTimeUsed / 1024)) & " K/S"
+                dLoadSpeed = CInt(iStart / iTimeUsed / 1024) & " K/S"
                 DSuDuV.Text = "下载速度 " & dLoadSpeed
                 txtState.Text = "  文件大小 " & (TotalSize / 1000 / 1000).ToString("F2") & " M" _
                               & vbCrLf & "  已下载 " & (FCurr / 1000 / 1000).ToString("F2") & " M" _
